@@ -129,7 +129,7 @@ Public Class Main
         'Load the registry keys:
         'Username
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "Username", Nothing) Is Nothing Then
             txtUsername.Text = ""
             WriteToLogger("The LDAP username is not set", GarmeLixRed)
@@ -137,7 +137,7 @@ Public Class Main
             ' Every stored setting is decoded in this order: Decrypt, then Base64, then UTF-8.
             ' Whatever writes these values must do the reverse: UTF-8 bytes, Base64, then encrypt.
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "Username", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -149,13 +149,13 @@ Public Class Main
 
         'Password
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "Password", Nothing) Is Nothing Then
             txtPassword.Text = ""
             WriteToLogger("The LDAP password is not set", GarmeLixRed)
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "Password", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -164,13 +164,13 @@ Public Class Main
 
         'LDAP Path
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "Path", Nothing) Is Nothing Then
             txtLDAPPath.Text = ""
             WriteToLogger("The LDAP path is not set", GarmeLixRed)
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "Path", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -179,12 +179,12 @@ Public Class Main
 
         'Entity ID
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "EntityID", Nothing) Is Nothing Then
             WriteToLogger("The EntityID is not set", GarmeLixRed)
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "EntityID", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -193,12 +193,12 @@ Public Class Main
 
         'Entity Key
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "EntityKey", Nothing) Is Nothing Then
             WriteToLogger("The EntityKey is not set", GarmeLixRed)
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "EntityKey", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -207,13 +207,13 @@ Public Class Main
 
         'Default Role
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "DefaultRole", Nothing) Is Nothing Then
             My.Settings.DefaultRole = "UL5"
             WriteToLogger("The DefaultRole is not set", GarmeLixRed)
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "DefaultRole", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -228,13 +228,13 @@ Public Class Main
 
         'Send Email
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "SendEmail", Nothing) Is Nothing Then
             My.Settings.SendEmail = "No"
             WriteToLogger("The SendEmail setting is not set", GarmeLixRed)
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "SendEmail", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -249,14 +249,14 @@ Public Class Main
         'Get the AD attributes:
         'UserAttribute-FullName:
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "UserAttribute-FullName", Nothing) Is Nothing Then
             ' When no attribute name is stored, the standard AD attribute is used. These names go
             ' straight into the search filter, the sort and the property lookups in GrabADData.
             UAFN = "displayName"
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UserAttribute-FullName", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -266,12 +266,12 @@ Public Class Main
 
         'UserAttribute-Email:
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "UserAttribute-Email", Nothing) Is Nothing Then
             UAEM = "mail"
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UserAttribute-Email", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -281,12 +281,12 @@ Public Class Main
 
         'UserAttribute-Phone:
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "UserAttribute-Phone", Nothing) Is Nothing Then
             UAPH = "telephoneNumber"
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UserAttribute-Phone", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -296,12 +296,12 @@ Public Class Main
 
         'UserAttribute-UserNo:
         If My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "UserAttribute-UserNo", Nothing) Is Nothing Then
             UAUN = "employeeID"
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UserAttribute-UserNo", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -315,10 +315,10 @@ Public Class Main
         UGUL3 = String.Empty
         UGUL4 = String.Empty
         If My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UL1Group", Nothing) IsNot Nothing Then
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                                        "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                                        "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                                         "UL1Group", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -326,10 +326,10 @@ Public Class Main
             WriteToLogger("UL1/AD Group reconciliation set to : " & UGUL1, GarmeLixBlue)
         End If
         If My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UL2Group", Nothing) IsNot Nothing Then
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                                        "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                                        "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                                         "UL2Group", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -337,10 +337,10 @@ Public Class Main
             WriteToLogger("UL2/AD Group reconciliation set to : " & UGUL2, GarmeLixBlue)
         End If
         If My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UL3Group", Nothing) IsNot Nothing Then
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                                        "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                                        "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                                         "UL3Group", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -348,10 +348,10 @@ Public Class Main
             WriteToLogger("UL3/AD Group reconciliation set to : " & UGUL3, GarmeLixBlue)
         End If
         If My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "UL4Group", Nothing) IsNot Nothing Then
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                                        "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                                        "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                                         "UL4Group", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
@@ -411,21 +411,21 @@ Public Class Main
 
         'Get the state of the no group mapping registry key
         Dim bytes1 As Byte() = Convert.FromBase64String(Decrypt(My.Computer.Registry.GetValue(
-            "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+            "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
             "No Group Mapping", Nothing)))
         ' "1" means No Group Mapping is on.
         Dim noGroup As String = Encoding.UTF8.GetString(bytes1)
 
         'If No Group Mapping is on, the default role must be set; it becomes the GroupTest value
         If noGroup = "1" And My.Computer.Registry.GetValue(
-                    "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                    "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "DefaultRole", Nothing) Is Nothing Then
             GroupTest = String.Empty
             WriteToLogger("ERROR: No Group Mapping is enabled but the default role is not specified. Go to Settings to resolve.", GarmeLixRed)
             Exit Sub
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
-                "HKEY_CURRENT_USER\Software\FendaTec, Inc.\LDAP Sync Tool",
+                "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "DefaultRole", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)

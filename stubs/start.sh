@@ -1,0 +1,17 @@
+#!/bin/bash
+# Starts, when not already up, the stand-ins that the program and its tests need on this machine
+# (see README): an X display, the organisation's API stand-in.
+here=$(cd "$(dirname "$0")" && pwd)
+: "${DISPLAY:=:99}"
+if ! xdpyinfo -display "$DISPLAY" >/dev/null 2>&1; then
+    Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp -noreset >/tmp/xvfb.log 2>&1 &
+fi
+if ! curl -s -o /dev/null http://127.0.0.1:18080/; then
+    (cd "$here/ApiServer/bin/Debug/net48" && exec mono ApiServer.exe 18080 >/tmp/api-standin.log 2>&1 &)
+fi
+for i in $(seq 50); do
+    xdpyinfo -display "$DISPLAY" >/dev/null 2>&1 && curl -s -o /dev/null http://127.0.0.1:18080/ && exit 0
+    sleep 0.2
+done
+echo "a stand-in did not start" >&2
+exit 1
