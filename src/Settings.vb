@@ -142,37 +142,37 @@ Public Class Settings
             Dim group1 As String = CommonStuff.Encrypt(Convert.ToBase64String(Encoding.UTF8.GetBytes(valUL1)))
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL1Group", group1)
             CommonStuff.WriteToLogger("The UL1 Group mapping has now been set", Color.Green)
-        ElseIf valUL1 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL1Group") = True Then
+        ElseIf valUL1 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL1Group") = True Then
             Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
             ' OpenSubKey with True opens the key writable, which DeleteValue requires.
-            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
             key.DeleteValue("UL1Group")
         End If
         If Not valUL2 = "-- Select Group --" Then
             Dim group2 As String = CommonStuff.Encrypt(Convert.ToBase64String(Encoding.UTF8.GetBytes(valUL2)))
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL2Group", group2)
             CommonStuff.WriteToLogger("The UL2 Group mapping has now been set", Color.Green)
-        ElseIf valUL2 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL2Group") = True Then
+        ElseIf valUL2 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL2Group") = True Then
             Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
             key.DeleteValue("UL2Group")
         End If
         If Not valUL3 = "-- Select Group --" Then
             Dim group3 As String = CommonStuff.Encrypt(Convert.ToBase64String(Encoding.UTF8.GetBytes(valUL3)))
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL3Group", group3)
             CommonStuff.WriteToLogger("The UL3 Group mapping has now been set", Color.Green)
-        ElseIf valUL3 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL3Group") = True Then
+        ElseIf valUL3 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL3Group") = True Then
             Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
             key.DeleteValue("UL3Group")
         End If
         If Not valUL4 = "-- Select Group --" Then
             Dim group4 As String = CommonStuff.Encrypt(Convert.ToBase64String(Encoding.UTF8.GetBytes(valUL4)))
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL4Group", group4)
             CommonStuff.WriteToLogger("The UL4 Group mapping has now been set", Color.Green)
-        ElseIf valUL4 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL4Group") = True Then
+        ElseIf valUL4 = "-- Select Group --" And CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL4Group") = True Then
             Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+            key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
             key.DeleteValue("UL4Group")
         End If
 
@@ -392,24 +392,24 @@ Public Class Settings
                 cmbUL2.Enabled = False
                 cmbUL3.Enabled = False
                 cmbUL4.Enabled = False
-                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL1Group") = True Then
+                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL1Group") = True Then
                     Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                     key.DeleteValue("UL1Group")
                 End If
-                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL2Group") = True Then
+                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL2Group") = True Then
                     Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                     key.DeleteValue("UL2Group")
                 End If
-                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL3Group") = True Then
+                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL3Group") = True Then
                     Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                     key.DeleteValue("UL3Group")
                 End If
-                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL4Group") = True Then
+                If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL4Group") = True Then
                     Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                    key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                     key.DeleteValue("UL4Group")
                 End If
             Else
@@ -473,24 +473,24 @@ Public Class Settings
             cmbUL2.Enabled = False
             cmbUL3.Enabled = False
             cmbUL4.Enabled = False
-            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL1Group") = True Then
+            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL1Group") = True Then
                 Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                 key.DeleteValue("UL1Group")
             End If
-            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL2Group") = True Then
+            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL2Group") = True Then
                 Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                 key.DeleteValue("UL2Group")
             End If
-            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL3Group") = True Then
+            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL3Group") = True Then
                 Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                 key.DeleteValue("UL3Group")
             End If
-            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool\", "UL4Group") = True Then
+            If CommonStuff.RegistryValueExists(My.Computer.Registry.CurrentUser, "Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL4Group") = True Then
                 Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
-                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool\", True)
+                key = key.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True)
                 key.DeleteValue("UL4Group")
             End If
         Else
