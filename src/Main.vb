@@ -535,7 +535,7 @@ Public Class Main
             ' back to True. Clearing the flag just before ReportProgress and setting it only after
             ' Rows.Add keeps each row from being overwritten before it is shown.
             While Not blnReported
-                Application.DoEvents()
+                Threading.Thread.Sleep(1)
             End While
             Dim entry As DirectoryEntry = searchResult.GetDirectoryEntry
             Dim adUserGroup As String = String.Empty
@@ -758,7 +758,7 @@ Public Class Main
             ' bgWorker2_ProgressChanged sets blnReported2 back to True only after writing it to
             ' the status box and the log.
             While Not blnReported2
-                Application.DoEvents()
+                Threading.Thread.Sleep(1)
             End While
 
             Dim CurrentRowJSON As String = ""
