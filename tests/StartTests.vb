@@ -65,30 +65,32 @@ Public Class StartTests
                 program.Timer1.Start()
                 program.QuitToolStripMenuItem.PerformClick()
             End Sub)
-        Assert.True(UiThread.Join(10000), "the message loop did not end")
         Assert.True(program.IsDisposed)
         Assert.False(program.Timer1.Enabled)
     End Sub
 
     <Fact>
     Public Sub TheActivityLoggerSwitchShowsTheLoggerAtStart()
-        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "QuavaVan.exe /activitylogger") With {.UseShellExecute = False})
+        ' The program's own build, so that it keeps its user settings apart from the tests' copy.
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "QuavaVan.exe /activitylogger") With {
+            .UseShellExecute = False, .WorkingDirectory = "../../../../src/bin/Debug/net48"})
         Try
             Dim deadline As Date = Date.Now.AddSeconds(30)
-            Do Until Windows().Contains("""ActivityLogger""")
-                Assert.True(Date.Now < deadline, "no ActivityLogger window: " & Windows())
+            ' The main window shows once Main_Load has ended.
+            Do Until Shown("GarmeLix LDAP Sync Tool")
+                Assert.True(Date.Now < deadline, "no main window")
                 Threading.Thread.Sleep(200)
             Loop
-            Assert.Contains("""GarmeLix LDAP Sync Tool""", Windows())
+            Assert.True(Shown("ActivityLogger"))
         Finally
             program.Kill()
         End Try
     End Sub
 
-    ' The titles of the X display's windows, as xwininfo lists them.
-    Private Function Windows() As String
-        Dim xwininfo As Process = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Return xwininfo.StandardOutput.ReadToEnd()
+    ' Whether a window with that title is shown on the X display.
+    Private Function Shown(title As String) As Boolean
+        Dim xdotool As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & title & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return xdotool.StandardOutput.ReadToEnd().Trim() <> ""
     End Function
 
 End Class

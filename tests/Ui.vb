@@ -5,23 +5,34 @@ Imports Microsoft.Win32
 ' instances (My.Forms) belong to, so background workers and Invoke behave as in the program.
 Module Ui
     Private Host As Form
-    Public UiThread As Thread
+    Private Stopping As Boolean
+    Private UiThread As Thread
 
     Public Sub Run(action As Action)
-        If UiThread Is Nothing OrElse Not UiThread.IsAlive Then
+        If UiThread Is Nothing Then
             Dim ready As New ManualResetEvent(False)
             UiThread = New Thread(Sub()
-                                         Host = New Form()
-                                         Dim handle As IntPtr = Host.Handle
-                                         ready.Set()
-                                         Application.Run()
-                                     End Sub)
+                                      Host = New Form()
+                                      Dim handle As IntPtr = Host.Handle
+                                      ready.Set()
+                                      Do Until Stopping
+                                          Application.DoEvents()
+                                          Thread.Sleep(5)
+                                      Loop
+                                  End Sub)
             UiThread.SetApartmentState(ApartmentState.STA)
             UiThread.IsBackground = True
             UiThread.Start()
             ready.WaitOne()
         End If
         Host.Invoke(action)
+    End Sub
+
+    ' Ends the UI thread after the last test, before the runner unloads the domain.
+    Public Sub [Stop]()
+        Reset()
+        Stopping = True
+        UiThread.Join()
     End Sub
 
     Public Function [Get](Of T)(value As Func(Of T)) As T
@@ -81,12 +92,10 @@ Module Ui
     End Property
 End Module
 
-' Ends the UI thread's message loop after the last test, before the runner unloads the domain.
 Public Class UiFixture
     Implements IDisposable
     Public Sub Dispose() Implements IDisposable.Dispose
-        Reset()
-        Run(Sub() Application.ExitThread())
+        [Stop]()
     End Sub
 End Class
 

@@ -1,0 +1,124 @@
+Imports System.Reflection
+
+' Against the directory stand-in (stubs/ldap): Alice (no group), Bob (Admins and Sales) and Carol
+' (Sales) are persons with mail; Dan has no mail and the printer is no person.
+<Collection("UI")>
+Public Class DirectoryTests
+
+    Private Const Path As String = "LDAP://127.0.0.1:3899/dc=example,dc=com"
+    Private Const Admin As String = "cn=admin,dc=example,dc=com"
+
+    Public Sub New()
+        Reset()
+        Store("Username", Admin)
+        Store("Password", "secret")
+        Store("Path", Path)
+        Store("EntityID", "1001")
+        Store("EntityKey", "key")
+        Store("DefaultRole", "UL5")
+        Program = [Get](Function() Forms.Main)
+    End Sub
+
+    Private ReadOnly Program As Main
+
+    Private Function Grid() As String()
+        Return [Get](Function() Program.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow) _
+            .Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToArray())
+    End Function
+
+    Private Sub Search()
+        Run(Sub()
+                Program.Show()
+                Program.btnSearch.PerformClick()
+            End Sub)
+        WaitFor(Function() Program.btnStartSync.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub SearchFillsTheGridSortedWithTheMappedRoles()
+        Store("UL1Group", "Admins")
+        Store("UL2Group", "Sales")
+        Search()
+        Assert.Equal({"UL5|E001|abrown|Alice Brown|alice@example.com|10000000000",
+                      "UL1| |bstone|Bob Stone|bob@example.com|555-0102",
+                      "UL2|E003|cyoung|Carol Young|carol@example.com|555-0101"}, Grid())
+        Assert.Equal("100%", [Get](Function() Program.pg1perc.Text))
+    End Sub
+
+    <Fact>
+    Public Sub StopCancelsTheSearchAndClearsTheGrid()
+        Run(Sub()
+                Program.Show()
+                Program.btnSearch.PerformClick()
+                Program.btnStopSearch.PerformClick()
+            End Sub)
+        WaitFor(Function() Not Program.bgWorker.IsBusy)
+        Assert.Empty(Grid())
+        Assert.True([Get](Function() Program.btnSearch.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithoutAPathReportsIt()
+        Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Punch Technologies, Inc.\LDAP Sync Tool", True).DeleteValue("Path")
+        Run(Sub()
+                Program.Show()
+                Program.btnSearch.PerformClick()
+            End Sub)
+        Assert.Equal("ERROR: The LDAP Path cannot be empty.", [Get](Function() Program.txtErr.Text))
+        Assert.False([Get](Function() Program.bgWorker.IsBusy))
+    End Sub
+
+    <Fact>
+    Public Sub CheckGroupFindsOnlyTheGroupsMembers()
+        Assert.True(CommonStuff.CheckGroup("Sales", "cyoung", Path, Admin, "secret"))
+        Assert.False(CommonStuff.CheckGroup("Admins", "cyoung", Path, Admin, "secret"))
+        Assert.False(CommonStuff.CheckGroup("Sales", "nobody", Path, Admin, "secret"))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsListsTheGroupsAndNoGroupMappingRemovesTheMappings()
+        Store("UL1Group", "Sales")
+        Run(Sub() Forms.Settings.Show())
+        Assert.Equal({"-- Select Group --", "Admins", "Sales"}, [Get](Function() Forms.Settings.cmbUL2.Items.Cast(Of String).ToArray()))
+        Assert.Equal("Sales", [Get](Function() Forms.Settings.cmbUL1.SelectedItem))
+        Run(Sub() Forms.Settings.chkNoGroupMapping.Checked = True)
+        Assert.Equal("1", Text.Encoding.UTF8.GetString(Convert.FromBase64String(CommonStuff.Decrypt(Microsoft.Win32.Registry.GetValue(KeyPath, "No Group Mapping", Nothing)))))
+        Assert.Null(Microsoft.Win32.Registry.GetValue(KeyPath, "UL1Group", Nothing))
+        Assert.False([Get](Function() Forms.Settings.cmbUL1.Enabled))
+    End Sub
+
+    <Fact>
+    Public Sub SyncPostsEachRowThenTheSyncFlagAndStopSyncStopsIt()
+        Search()
+        For Each pass As String In {"first", "second"}
+            Run(Sub() Program.btnStartSync.PerformClick())
+            WaitFor(Function() Not Program.bgWorker2.IsBusy)
+            Assert.True([Get](Function() Program.Timer1.Enabled))
+            Run(Sub() Program.btnStartSync.PerformClick())
+        Next
+        ' The stand-in knew the users after the first pass.
+        Assert.Contains("Carol Young: The User already exists", [Get](Function() Program.txtSyncStatus.Text))
+        Assert.Matches("Sync by cn=admin,dc=example,dc=com: org 1001 holds \d+ users", Log)
+        Assert.False([Get](Function() Program.Timer1.Enabled))
+        Assert.True([Get](Function() Program.txtLDAPPath.Enabled))
+    End Sub
+
+    <Fact>
+    Public Sub WhenTheCountdownEndsTheDirectoryIsReadAndPostedAgain()
+        Search()
+        Run(Sub() Program.btnStartSync.PerformClick())
+        WaitFor(Function() Not Program.bgWorker2.IsBusy)
+        Dim countDownFrom As FieldInfo = GetType(Main).GetField("CountDownFrom", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Run(Sub()
+                Program.Timer1.Stop()
+                Program.txtSyncStatus.Text = ""
+                countDownFrom.SetValue(Program, TimeSpan.Zero)
+                GetType(Main).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Program, {Nothing, EventArgs.Empty})
+            End Sub)
+        WaitFor(Function() Program.Timer1.Enabled)
+        Assert.Contains("Alice Brown: The User already exists", [Get](Function() Program.txtSyncStatus.Text))
+        Assert.Equal(3, Grid().Length)
+        Assert.Equal(TimeSpan.FromHours(24), [Get](Function() countDownFrom.GetValue(Program)))
+    End Sub
+
+End Class
