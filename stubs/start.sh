@@ -1,6 +1,7 @@
 #!/bin/bash
 # Starts, when not already up, the stand-ins that the program and its tests need on this machine
-# (see README): an X display, the organisation's API stand-in, the directory stand-in (slapd).
+# (see README): an X display, the organisation's API stand-in, the directory stand-in (slapd),
+# and CUPS with its PDF printer as the default printer.
 here=$(cd "$(dirname "$0")" && pwd)
 : "${DISPLAY:=:99}"
 if ! xdpyinfo -display "$DISPLAY" >/dev/null 2>&1; then
@@ -14,6 +15,12 @@ if ! ldapsearch -x -H ldap://127.0.0.1:3899 -b dc=example,dc=com -s base >/dev/n
     rm -rf "$db" && mkdir -p "$db"
     sed "s|STUBDIR|$here/ldap|; s|DBDIR|$db|g" "$here/ldap/slapd.conf" >"$db/slapd.conf"
     slapadd -q -f "$db/slapd.conf" -l "$here/ldap/sample.ldif" && slapd -f "$db/slapd.conf" -h ldap://127.0.0.1:3899/
+fi
+if ! lpstat -r >/dev/null 2>&1; then
+    /usr/sbin/cupsd && sleep 1
+fi
+if ! lpstat -d 2>/dev/null | grep -q PDF; then
+    lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E 2>/dev/null && lpadmin -d PDF
 fi
 for i in $(seq 50); do
     xdpyinfo -display "$DISPLAY" >/dev/null 2>&1 && curl -s -o /dev/null http://127.0.0.1:18080/ &&
