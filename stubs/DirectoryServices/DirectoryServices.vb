@@ -1,7 +1,6 @@
 ' Stand-in for System.DirectoryServices, whose Mono copy cannot sort (DirectorySearcher.Sort throws
 ' NotImplementedException). Only the members the program calls; the LDAP work is handed on to
 ' Novell.Directory.Ldap. Paths look like LDAP://host:port/base-dn.
-Imports System.Collections
 Imports System.Collections.Generic
 Imports System.Linq
 Imports Novell.Directory.Ldap
