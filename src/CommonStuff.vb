@@ -62,6 +62,8 @@ Public Module CommonStuff
             Return
         End If
         With My.Forms.ActivityLogger.rtcLogger
+            ' Mono drops SelectionColor on a box whose handle is not made yet (the logger not yet shown).
+            Dim handle As IntPtr = .Handle
             .SelectionStart = .TextLength
             .SelectionLength = 0
             .SelectionColor = colour

@@ -31,15 +31,17 @@ Public Class OutputTests
     Public Sub SaveWritesTheColouredLogAsRtfIntoTheLogFolder()
         Dim file As String = Path.Combine(CommonStuff.LogOutput, "ActivityLogger.rtf")
         IO.File.Delete(file)
+        ' Written before the logger is first shown, as Main_Load does.
         Run(Sub()
-                Forms.ActivityLogger.Show()
+                CommonStuff.WriteToLogger("A red line", Color.Red)
                 CommonStuff.WriteToLogger("A green line", Color.Green)
+                Forms.ActivityLogger.Show()
                 Forms.ActivityLogger.btnSave.PerformClick()
             End Sub)
         Dim rtf As String = IO.File.ReadAllText(file)
         Assert.StartsWith("{\rtf", rtf)
-        Assert.Contains("A green line", rtf)
-        Assert.Contains("\green128", rtf)
+        Assert.Contains("{\colortbl \red255\green0\blue0;\red0\green128\blue0;}", rtf)
+        Assert.Contains("\cf1 A green line", rtf)
     End Sub
 
     <Fact>
