@@ -202,7 +202,8 @@ Public Class Main
                 "EntityKey", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
-            My.Settings.EntityKey = originalString
+            ' Kept in the encrypted form, as in the registry, since My.Settings.Save writes it to a file.
+            My.Settings.EntityKey = Encrypt(returnValue)
         End If
 
         'Default Role
@@ -251,8 +252,9 @@ Public Class Main
         If My.Computer.Registry.GetValue(
                     "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                     "UserAttribute-FullName", Nothing) Is Nothing Then
-            ' When no attribute name is stored, the standard AD attribute is used. These names go
-            ' straight into the search filter, the sort and the property lookups in GrabADData.
+            ' When no attribute name is stored, or the placeholder is, the standard AD attribute is
+            ' used. These names go straight into the search filter, the sort and the property
+            ' lookups in GrabADData.
             UAFN = "displayName"
         Else
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
@@ -260,6 +262,7 @@ Public Class Main
                 "UserAttribute-FullName", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
+            If originalString = "-- Select Attribute --" Then originalString = "displayName"
             UAFN = originalString
         End If
         WriteToLogger("The AD User Name attribute set  to " & UAFN, GarmeLixBlue)
@@ -275,6 +278,7 @@ Public Class Main
                 "UserAttribute-Email", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
+            If originalString = "-- Select Attribute --" Then originalString = "mail"
             UAEM = originalString
         End If
         WriteToLogger("The AD User Email attribute set to " & UAEM, GarmeLixBlue)
@@ -290,6 +294,7 @@ Public Class Main
                 "UserAttribute-Phone", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
+            If originalString = "-- Select Attribute --" Then originalString = "telephoneNumber"
             UAPH = originalString
         End If
         WriteToLogger("The AD User Phone Number attribute set to " & UAPH, GarmeLixBlue)
@@ -305,6 +310,7 @@ Public Class Main
                 "UserAttribute-UserNo", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
+            If originalString = "-- Select Attribute --" Then originalString = "employeeID"
             UAUN = originalString
         End If
         WriteToLogger("The AD User ID attribute set to " & UAUN, GarmeLixBlue)

@@ -44,7 +44,7 @@ Public Class Settings
         End If
         If Not valEntityKey = "" Then
             Dim EntityKey As String = CommonStuff.Encrypt(Convert.ToBase64String(Encoding.UTF8.GetBytes(valEntityKey)))
-            My.Settings.EntityKey = txtEntityKey.Text
+            My.Settings.EntityKey = EntityKey
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "EntityKey", EntityKey)
             CommonStuff.WriteToLogger("The Entity Key has now been set", Color.Green)
         End If
@@ -101,13 +101,12 @@ Public Class Settings
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UserAttribute-Email", ua_Email)
             CommonStuff.WriteToLogger("The Email user attribute mapping has now been set", Color.Green)
         End If
-        ' There is no Case for "Telephone Number (Other)", so that label is stored as its own text
-        ' rather than as an attribute name. The matching Select in Settings_Load has no entry for
-        ' it either.
         If Not valUA_Phone = "" Then
             Select Case valUA_Phone
                 Case "Telephone Number"
                     valUA_Phone = "telephoneNumber"
+                Case "Telephone Number (Other)"
+                    valUA_Phone = "otherTelephone"
                 Case "Home"
                     valUA_Phone = "homePhone"
                 Case "Home (Other)"
@@ -272,6 +271,8 @@ Public Class Settings
             Select Case data
                 Case "telephoneNumber"
                     data = "Telephone Number"
+                Case "otherTelephone"
+                    data = "Telephone Number (Other)"
                 Case "homePhone"
                     data = "Home"
                 Case "otherHomePhone"
@@ -302,7 +303,7 @@ Public Class Settings
         ' With no credentials and no path the directory cannot be queried, so each group combo is
         ' limited to the placeholder and disabled. When only some of the three fields are filled,
         ' neither branch queries the directory. The combos then keep their designer list holding
-        ' just the placeholder.
+        ' just the placeholder, to which a stored group is added.
         If txtUsername.Text = "" And txtPassword.Text = "" And txtLDAPPath.Text = "" Then
             cmbUL1.Items.Add("-- Select Group --")
             cmbUL1.SelectedItem = "-- Select Group --"
@@ -323,8 +324,8 @@ Public Class Settings
                     ' to one list object would give them a shared CurrencyManager, so picking a
                     ' group in one would change the others.
                     cmbUL1.DataSource = GetAllADGroups()
-                    cmbUL1.SelectedItem = "-- Select Group --"
                 End If
+                cmbUL1.SelectedItem = "-- Select Group --"
             Else
                 Dim group1 As Byte() = Convert.FromBase64String(CommonStuff.Decrypt(CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL1Group", Nothing))))
                 Dim data1 As String = Encoding.UTF8.GetString(group1)
@@ -332,46 +333,51 @@ Public Class Settings
                     cmbUL1.DataSource = GetAllADGroups()
                 End If
                 ' The stored group is selected only after DataSource is set. Assigning DataSource
-                ' replaces the items and resets any selection made before it.
+                ' replaces the items and resets any selection made before it. With no list from the
+                ' directory the stored group is added to the designer list, so Save keeps it.
+                If cmbUL1.DataSource Is Nothing Then cmbUL1.Items.Add(data1)
                 cmbUL1.SelectedItem = data1
             End If
             If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL2Group", Nothing) Is Nothing Then
                 If Not txtUsername.Text = "" AndAlso Not txtPassword.Text = "" AndAlso Not txtLDAPPath.Text = "" Then
                     cmbUL2.DataSource = GetAllADGroups()
-                    cmbUL2.SelectedItem = "-- Select Group --"
                 End If
+                cmbUL2.SelectedItem = "-- Select Group --"
             Else
                 Dim group2 As Byte() = Convert.FromBase64String(CommonStuff.Decrypt(CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL2Group", Nothing))))
                 Dim data2 As String = Encoding.UTF8.GetString(group2)
                 If Not txtUsername.Text = "" AndAlso Not txtPassword.Text = "" AndAlso Not txtLDAPPath.Text = "" Then
                     cmbUL2.DataSource = GetAllADGroups()
                 End If
+                If cmbUL2.DataSource Is Nothing Then cmbUL2.Items.Add(data2)
                 cmbUL2.SelectedItem = data2
             End If
             If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL3Group", Nothing) Is Nothing Then
                 If Not txtUsername.Text = "" AndAlso Not txtPassword.Text = "" AndAlso Not txtLDAPPath.Text = "" Then
                     cmbUL3.DataSource = GetAllADGroups()
-                    cmbUL3.SelectedItem = "-- Select Group --"
                 End If
+                cmbUL3.SelectedItem = "-- Select Group --"
             Else
                 Dim group3 As Byte() = Convert.FromBase64String(CommonStuff.Decrypt(CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL3Group", Nothing))))
                 Dim data3 As String = Encoding.UTF8.GetString(group3)
                 If Not txtUsername.Text = "" AndAlso Not txtPassword.Text = "" AndAlso Not txtLDAPPath.Text = "" Then
                     cmbUL3.DataSource = GetAllADGroups()
                 End If
+                If cmbUL3.DataSource Is Nothing Then cmbUL3.Items.Add(data3)
                 cmbUL3.SelectedItem = data3
             End If
             If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL4Group", Nothing) Is Nothing Then
                 If Not txtUsername.Text = "" AndAlso Not txtPassword.Text = "" AndAlso Not txtLDAPPath.Text = "" Then
                     cmbUL4.DataSource = GetAllADGroups()
-                    cmbUL4.SelectedItem = "-- Select Group --"
                 End If
+                cmbUL4.SelectedItem = "-- Select Group --"
             Else
                 Dim group4 As Byte() = Convert.FromBase64String(CommonStuff.Decrypt(CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool", "UL4Group", Nothing))))
                 Dim data4 As String = Encoding.UTF8.GetString(group4)
                 If Not txtUsername.Text = "" AndAlso Not txtPassword.Text = "" AndAlso Not txtLDAPPath.Text = "" Then
                     cmbUL4.DataSource = GetAllADGroups()
                 End If
+                If cmbUL4.DataSource Is Nothing Then cmbUL4.Items.Add(data4)
                 cmbUL4.SelectedItem = data4
             End If
         End If
@@ -426,8 +432,8 @@ Public Class Settings
     ''' <summary>
     ''' Lists group names for the mapping combos. It binds with the current text box values rather
     ''' than the stored ones, so unsaved edits are used. The first entry is always the placeholder.
-    ''' Any exception, such as a bad path or a failed bind, makes it return Nothing instead of a
-    ''' list.
+    ''' Any exception, such as a bad path or a failed bind, is logged and makes it return Nothing
+    ''' instead of a list.
     ''' </summary>
     Public Function GetAllADGroups() As List(Of String)
         Try
@@ -454,6 +460,7 @@ Public Class Settings
             End If
             Return groupList
         Catch ex As Exception
+            CommonStuff.WriteToLogger("ERROR: " & ex.Message, Color.Red)
             Return Nothing
         End Try
     End Function

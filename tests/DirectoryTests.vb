@@ -88,6 +88,20 @@ Public Class DirectoryTests
     End Sub
 
     <Fact>
+    Public Sub SettingsKeepsTheStoredGroupWhenTheDirectoryCannotBeRead()
+        Store("Password", "wrong")
+        Store("UL1Group", "Sales")
+        Dim restart As Exception = Nothing
+        Run(Sub()
+                Forms.Settings.Show()
+                restart = Record.Exception(Sub() Forms.Settings.btnSave.PerformClick())
+            End Sub)
+        Assert.Contains("ERROR: ", Log)
+        Assert.IsType(Of NotSupportedException)(restart)
+        Assert.Equal("Sales", Text.Encoding.UTF8.GetString(Convert.FromBase64String(CommonStuff.Decrypt(Microsoft.Win32.Registry.GetValue(KeyPath, "UL1Group", Nothing)))))
+    End Sub
+
+    <Fact>
     Public Sub SyncPostsEachRowThenTheSyncFlagAndStopSyncStopsIt()
         Search()
         For Each pass As String In {"first", "second"}
