@@ -435,7 +435,9 @@ Public Class Main
                 "DefaultRole", Nothing))
             Dim bytes As Byte() = Convert.FromBase64String(returnValue)
             Dim originalString As String = Encoding.UTF8.GetString(bytes)
-            ' GroupTest is what GrabADData assigns for a UL level whose group name is empty.
+            ' GroupTest is what GrabADData assigns to a user that no mapped group matched. The
+            ' placeholder counts as not set, as in Main_Load.
+            If originalString = "-- Select a Role --" Then originalString = My.Settings.DefaultRole
             GroupTest = originalString
         End If
 
@@ -512,8 +514,8 @@ Public Class Main
     'Gets the AD data and sends the rows to be displayed in another aSync function
     Public Sub GrabADData(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgWorker.DoWork
         ' The running count is reported as UserState and becomes ProgressBar1.Value, whose Maximum
-        ' is 20000, so the bar covers up to 20000 users.
-        Dim usrWithNum As Int16 = 0         'start a counter to figure out how many users processed
+        ' is 20000, so the bar covers up to 20000 users and stays full past them.
+        Dim usrWithNum As Integer = 0       'start a counter to figure out how many users processed
         Dim adUsername As String = txtUsername.Text 'LDAP username
         Dim adPassword As String = txtPassword.Text     'LDAP password
         Dim ldapPath As String = txtLDAPPath.Text       'LDAP path
@@ -578,36 +580,37 @@ Public Class Main
                 adPhone = entry.Properties(UAPH).Value.ToString
             End If
 
-            ' With all four groups set, the checks run from UL4 down to UL1 and each match
-            ' overwrites the one before, so the lowest-numbered matching level wins: a user in
-            ' both the UL4 and UL2 groups ends with "UL2". A user in no group keeps the empty
-            ' string, which ProcessADGrid turns into the default role.
+            ' The checks run from UL4 down to UL1 and each match overwrites the one before, so the
+            ' lowest-numbered matching level wins: a user in both the UL4 and UL2 groups ends with
+            ' "UL2". A level with no group gives GroupTest while nothing has matched. With all four
+            ' groups set, a user in no group keeps the empty string, which ProcessADGrid turns into
+            ' the default role.
             If UGUL4 <> String.Empty Then
                 If CheckGroup(UGUL4, adUsr, txtLDAPPath.Text, txtUsername.Text, txtPassword.Text) = True Then
                     adUserGroup = "UL4"
                 End If
-            Else : adUserGroup = GroupTest
+            ElseIf adUserGroup = String.Empty Then : adUserGroup = GroupTest
             End If
 
             If UGUL3 <> String.Empty Then
                 If CheckGroup(UGUL3, adUsr, txtLDAPPath.Text, txtUsername.Text, txtPassword.Text) = True Then
                     adUserGroup = "UL3"
                 End If
-            Else : adUserGroup = GroupTest
+            ElseIf adUserGroup = String.Empty Then : adUserGroup = GroupTest
             End If
 
             If UGUL2 <> String.Empty Then
                 If CheckGroup(UGUL2, adUsr, txtLDAPPath.Text, txtUsername.Text, txtPassword.Text) = True Then
                     adUserGroup = "UL2"
                 End If
-            Else : adUserGroup = GroupTest
+            ElseIf adUserGroup = String.Empty Then : adUserGroup = GroupTest
             End If
 
             If UGUL1 <> String.Empty Then
                 If CheckGroup(UGUL1, adUsr, txtLDAPPath.Text, txtUsername.Text, txtPassword.Text) = True Then
                     adUserGroup = "UL1"
                 End If
-            Else : adUserGroup = GroupTest
+            ElseIf adUserGroup = String.Empty Then : adUserGroup = GroupTest
             End If
 
             ' Order must match the columns added in btnSearch_Click, because ProcessADGrid reads
@@ -641,7 +644,7 @@ Public Class Main
         DataGridView1.FirstDisplayedScrollingRowIndex = DataGridView1.RowCount - 1
         DataGridView1.Rows.Add(strRow)
 
-        ProgressBar1.Value = e.UserState
+        ProgressBar1.Value = Math.Min(CInt(e.UserState), ProgressBar1.Maximum)
         blnReported = True
 
     End Sub
@@ -672,8 +675,9 @@ Public Class Main
         End If
 
         ' SyncState 1 here means the countdown ran out while syncing, so the reloaded rows are
-        ' posted right away.
-        If SyncState = 1 Then       '  SyncState = 1 means the sync timer is running and new data has been loaded
+        ' posted right away. A reload that failed or was cancelled posts nothing; the countdown
+        ' goes on and the next one reads the directory again.
+        If SyncState = 1 And e.Cancelled = False And IsNothing(e.Error) Then       '  SyncState = 1 means the sync timer is running and new data has been loaded
             ReProcessADGrid()
         End If
 
@@ -749,7 +753,7 @@ Public Class Main
 
         WriteToLogger("Directory Processing starting...", GarmeLixBlue)
 
-        Dim usrWithNum As Int16 = 0        'A counter for the number of users processed
+        Dim usrWithNum As Integer = 0      'A counter for the number of users processed
 
         ' IsNewRow marks the empty entry row the grid shows at the end; it is skipped but still
         ' counted, so the progress count ends one above the number of users.
@@ -1018,7 +1022,7 @@ Public Class Main
         txtSyncStatus.AppendText(strRow2 & Chr(13) & Chr(10))
         WriteToLogger(Date.Now.ToString() & " - " + strRow2, Color.Black)
 
-        ProgressBar2.Value = e.UserState
+        ProgressBar2.Value = Math.Min(CInt(e.UserState), ProgressBar2.Maximum)
         blnReported2 = True
 
     End Sub

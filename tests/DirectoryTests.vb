@@ -36,13 +36,18 @@ Public Class DirectoryTests
 
     <Fact>
     Public Sub SearchFillsTheGridSortedWithTheMappedRoles()
+        ' UL2 and UL4 have no group; the default role is left on its placeholder, so UL5 applies.
         Store("UL1Group", "Admins")
-        Store("UL2Group", "Sales")
+        Store("UL3Group", "Sales")
+        Store("DefaultRole", "-- Select a Role --")
         Search()
         Assert.Equal({"UL5|E001|abrown|Alice Brown|alice@example.com|10000000000",
                       "UL1| |bstone|Bob Stone|bob@example.com|555-0102",
-                      "UL2|E003|cyoung|Carol Young|carol@example.com|555-0101"}, Grid())
+                      "UL3|E003|cyoung|Carol Young|carol@example.com|555-0101"}, Grid())
         Assert.Equal("100%", [Get](Function() Program.pg1perc.Text))
+        ' The 20001st user keeps the bar full.
+        Run(Sub() GetType(Main).GetMethod("bgWorker_ProgressChanged", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Program, {Nothing, New ComponentModel.ProgressChangedEventArgs(1, 20001)}))
+        Assert.Equal(20000, [Get](Function() Program.ProgressBar1.Value))
     End Sub
 
     <Fact>
@@ -123,16 +128,27 @@ Public Class DirectoryTests
         Run(Sub() Program.btnStartSync.PerformClick())
         WaitFor(Function() Not Program.bgWorker2.IsBusy)
         Dim countDownFrom As FieldInfo = GetType(Main).GetField("CountDownFrom", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim tick As MethodInfo = GetType(Main).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic)
         Run(Sub()
                 Program.Timer1.Stop()
                 Program.txtSyncStatus.Text = ""
                 countDownFrom.SetValue(Program, TimeSpan.Zero)
-                GetType(Main).GetMethod("Timer1_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Program, {Nothing, EventArgs.Empty})
+                tick.Invoke(Program, {Nothing, EventArgs.Empty})
             End Sub)
         WaitFor(Function() Program.Timer1.Enabled)
         Assert.Contains("Alice Brown: The User already exists", [Get](Function() Program.txtSyncStatus.Text))
         Assert.Equal(3, Grid().Length)
         Assert.Equal(TimeSpan.FromHours(24), [Get](Function() countDownFrom.GetValue(Program)))
+        ' A reload that fails posts nothing, not even the sync flag.
+        Run(Sub()
+                Program.Timer1.Stop()
+                Program.txtSyncStatus.Text = ""
+                Program.txtLDAPPath.Text = "LDAP://127.0.0.1:1/dc=example,dc=com"
+                countDownFrom.SetValue(Program, TimeSpan.Zero)
+                tick.Invoke(Program, {Nothing, EventArgs.Empty})
+            End Sub)
+        WaitFor(Function() Not Program.bgWorker.IsBusy)
+        Assert.Equal("", [Get](Function() Program.txtSyncStatus.Text))
     End Sub
 
 End Class
