@@ -101,6 +101,7 @@ Public Class Main
             WriteToLogger(Now.ToString("F") & " - This computer is not connected to the Internet. " _
                     & "Check the network connection and try again.", GarmeLixRed)
             Me.Close()
+            Exit Sub
         End If
 
         WriteToLogger("Starting up...", Color.Black)
@@ -460,7 +461,8 @@ Public Class Main
             My.Settings.ChangeAgent = txtUsername.Text
         End If
 
-        'Set the datagrid columns:
+        'Set the datagrid columns (clearing also drops the rows of an earlier search):
+        DataGridView1.Columns.Clear()
         DataGridView1.Columns.Add("Role", "Role")
         DataGridView1.Columns("Role").Width = 100
         DataGridView1.Columns.Add("User No", "User No")
@@ -755,8 +757,8 @@ Public Class Main
 
         Dim usrWithNum As Integer = 0      'A counter for the number of users processed
 
-        ' IsNewRow marks the empty entry row the grid shows at the end; it is skipped but still
-        ' counted, so the progress count ends one above the number of users.
+        ' IsNewRow marks the empty entry row the grid shows at the end; it is skipped, with no
+        ' progress report.
         For Each row As DataGridViewRow In DataGridView1.Rows
 
             If Me.bgWorker2.CancellationPending = True Then
@@ -778,6 +780,7 @@ Public Class Main
             'Build the JSON string for the API Post:
             If row.IsNewRow = True Then
                 'If this is the last row, do nothing with it
+                Continue For
             Else        'If it's not the last row:
 
                 'Get the logged in tech for the change agent:
@@ -1168,7 +1171,7 @@ Public Class Main
         saveFileDialog1.Filter = "Excel (*.xls) |*.xlsx"
         If saveFileDialog1.ShowDialog = DialogResult.OK Then
             ExportToExcel(saveFileDialog1.FileName, Me.DataGridView1)
+            WriteToLogger("AD Table exported to excel", GarmeLixBlue)
         End If
-        WriteToLogger("AD Table exported to excel", GarmeLixBlue)
     End Sub
 End Class

@@ -10,10 +10,10 @@ Public Class PercentProgressBar
         ProgressBarRenderer.DrawHorizontalBar(e.Graphics, New Rectangle(0, 0, Width, Height))
 
         ' Scales Value to pixels: Width 200, range 0–100, Value 25 gives 50.
-        Dim w As Integer = CInt(CDbl(Width) / (Maximum - Minimum) * Value)
+        Dim w As Integer = CInt(CDbl(Width) / (Maximum - Minimum) * (Value - Minimum))
         ProgressBarRenderer.DrawHorizontalChunks(e.Graphics, New Rectangle(0, 0, w, Height))
 
-        Dim percent As Integer = CInt((100 / (Maximum - Minimum)) * Value)
+        Dim percent As Integer = CInt((100 / (Maximum - Minimum)) * (Value - Minimum))
         TextRenderer.DrawText(e.Graphics, percent.ToString() + "%", SystemFonts.DefaultFont,
             New Rectangle(0, 2, Width, Height), Color.Black,
              TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
