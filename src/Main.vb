@@ -7,7 +7,6 @@ Imports System.DirectoryServices
 ''' </summary>
 Public Class Main
 
-    Private int As Integer = 2
     ''' <summary>
     ''' 0 when no sync is running, 1 while the countdown and posting cycle is active.
     ''' bgWorker_RunWorkerCompleted uses it to tell a timer-triggered reload from a manual search.
