@@ -64,7 +64,7 @@ Public Class ActivityLogger
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnSave.Click
+    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         ' Overwrites the same file on each save.
         IO.File.WriteAllText(CommonStuff.LogOutput + "\ActivityLogger.rtf", rtcLogger.Rtf)
     End Sub

@@ -36,7 +36,7 @@ Partial Class Main
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.FileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SettingsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ActivityLoggerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.QuitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HelpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.txtPassword = New System.Windows.Forms.TextBox()
@@ -156,7 +156,7 @@ Partial Class Main
         '
         'FileToolStripMenuItem
         '
-        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingsToolStripMenuItem, Me.ToolStripMenuItem1, Me.QuitToolStripMenuItem})
+        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingsToolStripMenuItem, Me.ActivityLoggerToolStripMenuItem, Me.QuitToolStripMenuItem})
         Me.FileToolStripMenuItem.Name = "FileToolStripMenuItem"
         Me.FileToolStripMenuItem.Size = New System.Drawing.Size(37, 20)
         Me.FileToolStripMenuItem.Text = "File"
@@ -167,11 +167,11 @@ Partial Class Main
         Me.SettingsToolStripMenuItem.Size = New System.Drawing.Size(154, 22)
         Me.SettingsToolStripMenuItem.Text = "Settings"
         '
-        'ToolStripMenuItem1
+        'ActivityLoggerToolStripMenuItem
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(154, 22)
-        Me.ToolStripMenuItem1.Text = "Activity Logger"
+        Me.ActivityLoggerToolStripMenuItem.Name = "ActivityLoggerToolStripMenuItem"
+        Me.ActivityLoggerToolStripMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.ActivityLoggerToolStripMenuItem.Text = "Activity Logger"
         '
         'QuitToolStripMenuItem
         '
@@ -370,7 +370,7 @@ Partial Class Main
     Friend WithEvents txtUsername As TextBox
     Friend WithEvents Label4 As Label
     Friend WithEvents Label5 As Label
-    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ActivityLoggerToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DataGridView1 As DataGridView
     Friend WithEvents Timer1 As Timer
     Friend WithEvents Label6 As Label

@@ -1095,7 +1095,7 @@ Public Class Main
     End Sub
 
     'This should display the ActivityLogger
-    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub ActivityLoggerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ActivityLoggerToolStripMenuItem.Click
         ActivityLogger.Show()
     End Sub
 

@@ -36,7 +36,7 @@ Public Class StartTests
     Public Sub MenusOpenTheActivityLoggerAndHelp()
         Run(Sub()
                 Forms.Main.Show()
-                Forms.Main.ToolStripMenuItem1.PerformClick()
+                Forms.Main.ActivityLoggerToolStripMenuItem.PerformClick()
                 Forms.Main.HelpToolStripMenuItem.PerformClick()
             End Sub)
         Assert.True([Get](Function() Forms.ActivityLogger.Visible))
