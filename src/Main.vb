@@ -658,7 +658,7 @@ Public Class Main
             DataGridView1.Rows.Clear()
         Else    'Completed:
             pg1perc.Text = "100%"
-            ProgressBar1.Value = 20000
+            ProgressBar1.Value = ProgressBar1.Maximum
             ProgressBar2.Visible = True
             txtUsername.Enabled = True
             txtPassword.Enabled = True
@@ -1039,7 +1039,7 @@ Public Class Main
         Else
 
             pb2perc.Text = "100%"
-            ProgressBar2.Value = 20000
+            ProgressBar2.Value = ProgressBar2.Maximum
             btnExportToExcel.Visible = True
             btnStartSync.Visible = True
             txtSyncStatus.Visible = True
