@@ -562,7 +562,7 @@ Public Class Main
                 adUsr = " "
             Else
                 ' The lowercased account name is what CheckGroup is given for every group test.
-                adUsr = entry.Properties("sAMAccountName").Value.ToLower.ToString
+                adUsr = entry.Properties("sAMAccountName").Value.ToLower
             End If
             If entry.Properties(UAFN).Value = String.Empty Then
                 adFullName = " "
@@ -783,7 +783,7 @@ Public Class Main
             Else        'If it's not the last row:
 
                 'Get the logged in tech for the change agent:
-                Dim strSlash As String = My.Settings.ChangeAgent.ToString
+                Dim strSlash As String = My.Settings.ChangeAgent
                 Dim strLoggedInTech As String = strSlash.Substring(strSlash.LastIndexOf("\") + 1)
 
                 'Build the JSON string:
@@ -915,7 +915,7 @@ Public Class Main
 
                     Try
                         'Get the logged in tech for the change agent:
-                        Dim strSlash As String = My.Settings.ChangeAgent.ToString
+                        Dim strSlash As String = My.Settings.ChangeAgent
                         Dim strLoggedInTech As String = strSlash.Substring(strSlash.LastIndexOf("\") + 1)
 
                         'Build the JSON string:
@@ -1071,7 +1071,7 @@ Public Class Main
         CurrentRowJSON = ""
 
         'Get the logged in tech for the change agent:
-        Dim strSlash As String = My.Settings.ChangeAgent.ToString
+        Dim strSlash As String = My.Settings.ChangeAgent
         Dim strLoggedInTech As String = strSlash.Substring(strSlash.LastIndexOf("\") + 1)
 
         Try

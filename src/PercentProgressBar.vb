@@ -10,7 +10,7 @@ Public Class PercentProgressBar
         ProgressBarRenderer.DrawHorizontalBar(e.Graphics, New Rectangle(0, 0, Width, Height))
 
         ' Scales Value to pixels: Width 200, range 0–100, Value 25 gives 50.
-        Dim w As Integer = CInt(CDbl(Width) / (Maximum - Minimum) * (Value - Minimum))
+        Dim w As Integer = CInt(Width / (Maximum - Minimum) * (Value - Minimum))
         ProgressBarRenderer.DrawHorizontalChunks(e.Graphics, New Rectangle(0, 0, w, Height))
 
         Dim percent As Integer = CInt((100 / (Maximum - Minimum)) * (Value - Minimum))
