@@ -200,8 +200,6 @@ Public Class Main
             Dim returnValue As String = Decrypt(My.Computer.Registry.GetValue(
                 "HKEY_CURRENT_USER\Software\Punch Technologies, Inc.\LDAP Sync Tool",
                 "EntityKey", Nothing))
-            Dim bytes As Byte() = Convert.FromBase64String(returnValue)
-            Dim originalString As String = Encoding.UTF8.GetString(bytes)
             ' Kept in the encrypted form, as in the registry, since My.Settings.Save writes it to a file.
             My.Settings.EntityKey = Encrypt(returnValue)
         End If
